@@ -1,0 +1,11 @@
+''' <summary>
+''' No server-side logic runs when this page loads.
+''' </summary>
+Public Class About
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+End Class

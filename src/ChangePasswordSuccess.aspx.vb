@@ -1,0 +1,11 @@
+''' <summary>
+''' Confirmation page; nothing runs on load.
+''' </summary>
+Public Class ChangePasswordSuccess
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+End Class

@@ -1,0 +1,58 @@
+Public Class addacake2
+    Inherits System.Web.UI.Page
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+    Protected Sub btn_tag_Click(sender As Object, e As EventArgs) Handles btn_tag.Click
+        Dim cakeId As Integer = Request.Params("cakeId")
+
+        For Each tagging As ListItem In cbl_tags.Items
+            If tagging.Selected = True Then
+                CakeThatIBaked.addTag(tagging.Value, cakeId)
+            End If
+        Next
+
+        If tb_tags.Text = "" Then
+
+        Else
+            Dim theTags() As String
+            Dim Tag As String
+            Tag = tb_tags.Text
+            Dim s As String = Tag
+            theTags = s.Split(New Char() {","c})
+
+            For Each theTag As String In theTags
+                CakeThatIBaked.addNewTag(theTag, cakeId)
+            Next
+
+        End If
+
+
+        For Each tagging As ListItem In cbl_rec.Items
+            If tagging.Selected = True Then
+                CakeThatIBaked.addRTag(tagging.Value, cakeId)
+            End If
+        Next
+
+        If tb_rtags.Text = "" Then
+
+        Else
+            Dim theTags() As String
+            Dim Tag As String
+            Tag = tb_rtags.Text
+            Dim s As String = Tag
+            theTags = s.Split(New Char() {","c})
+
+            For Each theTag As String In theTags
+                CakeThatIBaked.addNewrTag(theTag, cakeId)
+            Next
+
+        End If
+
+
+        Response.Redirect("details.aspx?cakeNo=" & cakeId)
+
+    End Sub
+End Class
