@@ -21,7 +21,7 @@ Public Class addacake
         fu_CakePic.SaveAs(Server.MapPath("Pictures") & "/" & newPicName)
 
         'insert into cake Database ( and Chefhat star)
-        Dim userId As Integer = getUserNumber(User.Identity.Name)
+        Dim userId As Integer = Class1.getUserNumber(User.Identity.Name)
         Dim sqlAddCake As String = "INSERT INTO Cakes (CakeTitle,Author,CakeDescription,CakeRating,CakePictureMain) VALUES (@f1,@f2,@f3,@f4,@f5)"
         Dim connection As New OleDbConnection(ConfigurationManager.ConnectionStrings("CakeConnection").ConnectionString)
         Dim command As New OleDbCommand(sqlAddCake, connection)
@@ -49,7 +49,7 @@ Public Class addacake
         command2.Dispose()
         connection2.Dispose()
         ' Points are awarded only after both queries succeed.
-        addCakePoint(userId, 10, "AddCake")
+        Class1.addCakePoint(userId, 10, "AddCake")
 
         Response.Redirect("addacake2.aspx?cakeId=" & newCakeId)
     End Sub

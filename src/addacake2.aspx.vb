@@ -10,7 +10,7 @@ Public Class addacake2
 
         For Each tagging As ListItem In cbl_tags.Items
             If tagging.Selected = True Then
-                CakeThatIBaked.addTag(tagging.Value, cakeId)
+                Class1.addTag(tagging.Value, cakeId)
             End If
         Next
 
@@ -24,7 +24,7 @@ Public Class addacake2
             theTags = s.Split(New Char() {","c})
 
             For Each theTag As String In theTags
-                CakeThatIBaked.addNewTag(theTag, cakeId)
+                Class1.addNewTag(theTag, cakeId)
             Next
 
         End If
@@ -32,7 +32,7 @@ Public Class addacake2
 
         For Each tagging As ListItem In cbl_rec.Items
             If tagging.Selected = True Then
-                CakeThatIBaked.addRTag(tagging.Value, cakeId)
+                Class1.addRTag(tagging.Value, cakeId)
             End If
         Next
 
@@ -46,7 +46,7 @@ Public Class addacake2
             theTags = s.Split(New Char() {","c})
 
             For Each theTag As String In theTags
-                CakeThatIBaked.addNewrTag(theTag, cakeId)
+                Class1.addNewrTag(theTag, cakeId)
             Next
 
         End If

@@ -29,7 +29,7 @@ Public Class addblogpost
 
         databaseConnection = New OleDbConnection(ConfigurationManager.ConnectionStrings("CakeConnection").ConnectionString)
         databaseCommand = New OleDbCommand(sql, databaseConnection)
-        databaseCommand.Parameters.AddWithValue("@f1", getUserNumber(User.Identity.Name))
+        databaseCommand.Parameters.AddWithValue("@f1", Class1.getUserNumber(User.Identity.Name))
         databaseCommand.Parameters.AddWithValue("@f2", tb_title.Text)
         databaseCommand.Parameters.AddWithValue("@f3", tb_post.Text)
         databaseCommand.Parameters.AddWithValue("@f4", CurrTime)
@@ -39,7 +39,7 @@ Public Class addblogpost
         databaseConnection.Close()
         databaseCommand.Dispose()
         databaseConnection.Dispose()
-        Dim redirectname As String = "Blogs.aspx?blogId=" + User.Identity.Name + "&uno=" & getUserNumber(User.Identity.Name)
+        Dim redirectname As String = "Blogs.aspx?blogId=" + User.Identity.Name + "&uno=" & Class1.getUserNumber(User.Identity.Name)
         Response.Redirect(redirectname)
 
     End Sub

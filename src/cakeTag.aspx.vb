@@ -14,17 +14,17 @@ Public Class cakeTag
         Dim cakeId As Integer = CInt(Request.Params("cakeId"))
         For Each item As ListItem In cbl_tags.Items
             If item.Selected Then
-                Call addTag(item.Value, cakeId)
+                Call Class1.addTag(item.Value, cakeId)
             End If
         Next
         If tb_tags.Text = "" Then
         Else
             Dim tags As String() = tb_tags.Text.Split(",")
             For Each tag As String In tags
-                Call addNewTag(tag, cakeId)
+                Call Class1.addNewTag(tag, cakeId)
             Next
         End If
-        addCakePoint(getUserNumber(User.Identity.Name), 1, "Cake Tag")
+        Class1.addCakePoint(Class1.getUserNumber(User.Identity.Name), 1, "Cake Tag")
         Response.Redirect("details.aspx?cakeNo=" & cakeId)
 
 

@@ -17,7 +17,7 @@ Public Class AddaTip
     End Sub
 
     Protected Sub btn_tipAdd_Click(sender As Object, e As EventArgs) Handles btn_tipAdd.Click
-        Dim userid As Integer = getUserNumber(User.Identity.Name)
+        Dim userid As Integer = Class1.getUserNumber(User.Identity.Name)
         Dim sql As String
         Dim databaseConnection As OleDbConnection
         Dim databaseCommand As OleDbCommand
@@ -33,7 +33,7 @@ Public Class AddaTip
         databaseConnection.Close()
         databaseCommand.Dispose()
         databaseConnection.Dispose()
-        CakeThatIBaked.addCakePoint(userid, 5, "TipComment")
+        Class1.addCakePoint(userid, 5, "TipComment")
         Response.Redirect("tips.aspx")
 
 

@@ -1,0 +1,7 @@
+<%@ Page Title="Log In" Language="vb" MasterPageFile="~/Site.Master" AutoEventWireup="false" CodeBehind="Login.aspx.vb" Inherits="CakeThatIBaked.Login" %>
+<asp:Content ID="BodyContent" runat="server" ContentPlaceHolderID="MainContent">
+    <h2>Log In</h2>
+    <p>Please enter your username and password.
+        <asp:HyperLink ID="RegisterHyperLink" runat="server" EnableViewState="false">Register</asp:HyperLink> if you don't have an account.</p>
+    <asp:Login ID="LoginUser" runat="server" EnableViewState="false" RenderOuterTable="false" />
+</asp:Content>
