@@ -22,6 +22,12 @@ Public Class TipsBlogsTests
         b.Submit(button, "Select")
     End Sub
 
+    ' Opens path and checks that it sends the browser on to target.
+    Private Shared Sub Sends(ByVal b As Browser, ByVal path As String, ByVal target As String)
+        b.Open(path)
+        Assert.Equal(target, b.Location)
+    End Sub
+
     <Fact>
     Public Sub AddTipStoresItWithFivePointsAndReturnsToTips()
         Dim no As Long
@@ -36,12 +42,8 @@ Public Class TipsBlogsTests
 
     <Fact>
     Public Sub AddTipTurnsAwayVisitorsAndBronzeButNotAMemberWithNoRole()
-        Dim b As New Browser()
-        b.Open("AddaTip.aspx")
-        Assert.Equal("/opps.aspx?id=8", b.Location)
-        Dim bronze As Browser = Member("Bronze")
-        bronze.Open("AddaTip.aspx")
-        Assert.Equal("/opps.aspx?id=9", bronze.Location)
+        Sends(New Browser(), "AddaTip.aspx", "/opps.aspx?id=8")
+        Sends(Member("Bronze"), "AddaTip.aspx", "/opps.aspx?id=9")
         Dim plain As Browser = Member(Nothing)
         plain.Open("AddaTip.aspx")
         Assert.Equal(200, plain.Status)
@@ -88,15 +90,9 @@ Public Class TipsBlogsTests
 
     <Fact>
     Public Sub CommentOnTipTurnsAwayVisitorsNoTipAndBronze()
-        Dim b As New Browser()
-        b.Open("commentOnTip.aspx?id=1")
-        Assert.Equal("/opps.aspx?id=5", b.Location)
-        b = Member("Silver")
-        b.Open("commentOnTip.aspx")
-        Assert.Equal("/opps.aspx?id=6", b.Location)
-        b = Member("Bronze")
-        b.Open("commentOnTip.aspx?id=1")
-        Assert.Equal("/opps.aspx?id=7", b.Location)
+        Sends(New Browser(), "commentOnTip.aspx?id=1", "/opps.aspx?id=5")
+        Sends(Member("Silver"), "commentOnTip.aspx", "/opps.aspx?id=6")
+        Sends(Member("Bronze"), "commentOnTip.aspx?id=1", "/opps.aspx?id=7")
     End Sub
 
     <Fact>
@@ -116,12 +112,8 @@ Public Class TipsBlogsTests
     <Fact>
     Public Sub BlogPagesTurnAwayVisitorsMembersBelowGoldAndMissingBlogId()
         Dim b As New Browser()
-        b.Open("Blogs.aspx")
-        Assert.Equal("/blogselect.aspx", b.Location)
-        b.Open("addblogpost.aspx")
-        Assert.Equal("/opps.aspx?id=10", b.Location)
-        b = Member("Silver")
-        b.Open("addblogpost.aspx")
-        Assert.Equal("/opps.aspx?id=11", b.Location)
+        Sends(b, "Blogs.aspx", "/blogselect.aspx")
+        Sends(b, "addblogpost.aspx", "/opps.aspx?id=10")
+        Sends(Member("Silver"), "addblogpost.aspx", "/opps.aspx?id=11")
     End Sub
 End Class
