@@ -61,7 +61,7 @@ Partial Public Class newtips
         'make sure it is a viable starting square
         '***************
         'fill level5 cake
-        Do Until checkaccess(5, ss) = False
+        Do While checkaccess(5, ss) = False
             ss = ran.Next(1, 81)
         Loop
         'add the picture into imagesquares

@@ -297,7 +297,6 @@ Public Class testPage
 
         connect.Open()
         popdr = command.ExecuteReader
-        popdr.Read()
 
         Dim np As Integer = 1
         If popdr.HasRows Then
@@ -328,7 +327,6 @@ Public Class testPage
 
         connect.Open()
         popdr = command.ExecuteReader
-        popdr.Read()
 
         Dim np As Integer = 1
         If popdr.HasRows Then

@@ -438,7 +438,7 @@ Namespace Global.System.Data.OleDb
         Inherits DbDataAdapter
     End Class
 
-    ' Registered in Web.config under the invariant name System.Data.OleDb for SqlDataSource.
+    ' Registered in Web.config under the invariant name CakeThatIBaked.OleDb for SqlDataSource.
     Public Class OleDbFactory
         Inherits DbProviderFactory
         Public Shared ReadOnly Instance As New OleDbFactory()
