@@ -2,7 +2,7 @@
 <asp:Content ID="BodyContent" runat="server" ContentPlaceHolderID="MainContent">
     <h2>Tag a Cake</h2>
     <asp:CheckBoxList ID="cbl_tags" runat="server" DataSourceID="SqlDataSource1" DataTextField="TagName" DataValueField="ID" RepeatLayout="Flow" />
-    <asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="System.Data.OleDb"
+    <asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="CakeThatIBaked.OleDb"
         SelectCommand="SELECT ID, TagName FROM CakeTags ORDER BY TagName" />
     <p>New tags (separated by commas): <asp:TextBox ID="tb_tags" runat="server" /></p>
     <asp:Button ID="btn_tag" runat="server" Text="Tag" />

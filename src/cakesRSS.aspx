@@ -7,13 +7,13 @@
 <asp:Repeater ID="Repeater1" runat="server" DataSourceID="SqlDataSource1">
 <ItemTemplate>
 <item>
-<title><%# Server.HtmlEncode(Eval("CakeTitle")) %></title>
-<description><%# Server.HtmlEncode(Eval("CakeDescription")) %></description>
+<title><%# Server.HtmlEncode(Eval("CakeTitle", "{0}")) %></title>
+<description><%# Server.HtmlEncode(Eval("CakeDescription", "{0}")) %></description>
 <link><%# New Uri(Request.Url, "details.aspx?cakeNo=" & CStr(Eval("ID"))) %></link>
 </item>
 </ItemTemplate>
 </asp:Repeater>
-<asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="System.Data.OleDb"
+<asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="CakeThatIBaked.OleDb"
     SelectCommand="SELECT ID, CakeTitle, CakeDescription FROM Cakes ORDER BY ID DESC" />
 </channel>
 </rss>

@@ -27,7 +27,7 @@
             </asp:Panel>
         </ItemTemplate>
     </asp:FormView>
-    <asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="System.Data.OleDb"
+    <asp:SqlDataSource ID="SqlDataSource1" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="CakeThatIBaked.OleDb"
         SelectCommand="SELECT ID FROM Cakes WHERE ID = ?">
         <SelectParameters><asp:QueryStringParameter Name="cakeNo" QueryStringField="cakeNo" Type="Int32" /></SelectParameters>
     </asp:SqlDataSource>
@@ -44,7 +44,7 @@
         <LayoutTemplate><asp:PlaceHolder ID="itemPlaceholder" runat="server" /></LayoutTemplate>
         <ItemTemplate><p><%# Eval("Comment") %> (<%# Eval("UserName") %>)</p></ItemTemplate>
     </asp:ListView>
-    <asp:SqlDataSource ID="SqlDataSource2" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="System.Data.OleDb"
+    <asp:SqlDataSource ID="SqlDataSource2" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="CakeThatIBaked.OleDb"
         SelectCommand="SELECT CakeComments.Comment, aspnet_Users.UserName FROM CakeComments INNER JOIN aspnet_Users ON CakeComments.Author = aspnet_Users.UserId WHERE CakeComments.CakeId = ? ORDER BY CakeComments.ID">
         <SelectParameters><asp:QueryStringParameter Name="cakeNo" QueryStringField="cakeNo" Type="Int32" /></SelectParameters>
     </asp:SqlDataSource>

@@ -9,6 +9,6 @@
             <asp:HyperLinkField DataNavigateUrlFields="ID" DataNavigateUrlFormatString="details.aspx?cakeNo={0}" Text="Details" />
         </Columns>
     </asp:GridView>
-    <asp:SqlDataSource ID="CakeDatabaseConnection" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="System.Data.OleDb"
+    <asp:SqlDataSource ID="CakeDatabaseConnection" runat="server" ConnectionString="<%$ ConnectionStrings:CakeConnection %>" ProviderName="CakeThatIBaked.OleDb"
         SelectCommand="SELECT ID, CakeTitle, CakeRating, CakePictureMain FROM Cakes ORDER BY ID DESC" />
 </asp:Content>

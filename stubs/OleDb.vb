@@ -1,7 +1,7 @@
 ' Stand-in for the System.Data.OleDb classes the site calls (Mono's throw NotImplementedException).
 ' It hands the work to SQLite through Mono.Data.Sqlite, keeping OLE DB's meaning: parameters bind
 ' by position (the n-th one fills the n-th @name or ? marker), and Access's SELECT TOP n, Rnd(x)
-' and Timer() work. OleDbDataSource (every SqlDataSource, through Web.config) uses OleDbFactory.
+' and Timer() work. OleDbFactory serves SqlDataSource controls through Web.config.
 Imports System.Data
 Imports System.Data.Common
 Imports System.Text.RegularExpressions
@@ -438,14 +438,7 @@ Namespace Global.System.Data.OleDb
         Inherits DbDataAdapter
     End Class
 
-    ' Web.config maps SqlDataSource to this: the site's data sources all use OleDbFactory.
-    Public Class OleDbDataSource
-        Inherits System.Web.UI.WebControls.SqlDataSource
-        Protected Overrides Function GetDbProviderFactory() As DbProviderFactory
-            Return OleDbFactory.Instance
-        End Function
-    End Class
-
+    ' Registered in Web.config under the invariant name CakeThatIBaked.OleDb for SqlDataSource.
     Public Class OleDbFactory
         Inherits DbProviderFactory
         Public Shared ReadOnly Instance As New OleDbFactory()
