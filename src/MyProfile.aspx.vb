@@ -263,6 +263,9 @@ Public Class MyProfile
     End Function
     Protected Sub btn_cashIn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_cashIn.Click
         'If you have all coniditions success then remove current role add new role and update table
+        'The flags are Shared: clear them and bind this member's stats, which set them
+        cakepointsok = False : totalcakesok = False : averagecakeok = False : cakecomments = False : tipcountok = False : tiplikeok = False
+        Repeater1.DataBind()
         'Bronze
         If User.IsInRole("Bronze") Then
             If cakepointsok = True And totalcakesok = True And averagecakeok = True And cakecomments Then

@@ -97,7 +97,7 @@ Public Module Db
 
     ' Runs sql with ? markers filled by values in order, and gives the first column of the first row.
     Public Function Scalar(ByVal sql As String, ByVal ParamArray values() As Object) As Object
-        Using conn As New SqliteConnection("Data Source=" & Dir & "/CakeThatIBaked.db;Version=3")
+        Using conn As New SqliteConnection("Data Source=" & Dir & "/CakeThatIBaked.db;Version=3;Journal Mode=WAL")
             conn.Open()
             Using cmd As New SqliteCommand(sql, conn)
                 For Each v As Object In values
