@@ -143,7 +143,7 @@ Public Class CakeTests
 
     <Fact>
     Public Sub RateTheCakeInsertsUpdatesAndRoundsHalvesToEven()
-        Dim id As Integer = CInt(Db.Scalar("INSERT INTO Cakes (CakeTitle, CakeRating) VALUES ('r', 2); SELECT last_insert_rowid()"))
+        Dim id As Integer = CInt(Db.Scalar("INSERT INTO Cakes (CakeTitle, CakeRating, CakePictureMain) VALUES ('r', 2, 'Pictures/cakewall.png'); SELECT last_insert_rowid()"))
         Class1.updatecakeRating(id)
         Assert.Equal(2L, Db.Scalar("SELECT CakeRating FROM Cakes WHERE ID = ?", id))
         Class1.rateTheCake(1, id, 2)

@@ -9,7 +9,7 @@ Public Class ProfileTests
         Dim id As Object = UserNo(name)
         Db.Scalar("INSERT INTO CakePoints (userid, points, reason) VALUES (?, ?, 'test')", id, points)
         For Each r As Integer In ratings
-            Db.Scalar("INSERT INTO Cakes (CakeTitle, Author, CakeRating) VALUES ('Cake', ?, ?)", id, r)
+            Db.Scalar("INSERT INTO Cakes (CakeTitle, Author, CakeRating, CakePictureMain) VALUES ('Cake', ?, ?, 'Pictures/cakewall.png')", id, r)
         Next
         Rows(comments, "INSERT INTO CakeComments (CakeId, Author, Comment) SELECT 1, ?, 'Yum' FROM n", id)
         Return b
