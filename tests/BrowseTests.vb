@@ -3,6 +3,16 @@ Imports System.Web
 Imports Xunit
 
 Public Class BrowseTests
+    Implements IDisposable
+    ' Building a page or an HttpContext makes Mono read configuration as a web site's, which lacks the
+    ' tests' CakeConnection: each test puts the tests' own back when it ends.
+    Private Shared ReadOnly configSystem As Reflection.FieldInfo = GetType(System.Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+    Private ReadOnly saved As Object = configSystem.GetValue(Nothing)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        HttpContext.Current = Nothing
+        configSystem.SetValue(Nothing, saved)
+    End Sub
 
     Private Shared Function Cake() As Long
         Return CLng(Db.Scalar("INSERT INTO Cakes (CakeTitle, Author, CakeDescription, CakeRating, CakePictureMain) VALUES ('t', 0, 'd', 0, 'Pictures/cakewall.png') RETURNING ID"))

@@ -3,6 +3,9 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
+' The tests share the site's one database, so they run one at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Drives the running site as a browser does: it keeps its cookies, follows no redirect by itself,
 ' and posts a form back with the hidden fields of the page it loaded last.
 Public Class Browser
@@ -31,7 +34,8 @@ Public Class Browser
     ' as in "cbl_tags$0"); each stands for the page's field whose name ends in it.
     Public Function Submit(ByVal ParamArray pairs() As String) As String
         Dim fields As Dictionary(Of String, String) = FormFields(pairs)
-        Return Send(client.PostAsync(page, New FormUrlEncodedContent(fields)))
+        Dim body As String = String.Join("&", fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(f.Value)))
+        Return Send(client.PostAsync(page, New StringContent(body, Text.Encoding.UTF8, "application/x-www-form-urlencoded")))
     End Function
 
     ' The same, with a file in the FileUpload whose ID is fileId.
