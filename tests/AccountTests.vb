@@ -28,9 +28,7 @@ Public Class AccountTests
         Assert.Contains("Log Out", b.Html)
 
         Dim again As New Browser()
-        again.Open("Register.aspx")
-        again.Submit("UserName", name, "Password", "Passw0rd!", "ConfirmPassword", "Passw0rd!", "Email", "x@example.org",
-                     "Question", "Cake?", "Answer", "Yes", "StepNextButtonButton", "Create User")
+        again.Register(name)
         Assert.Equal(200, again.Status)
         Assert.Contains("Please enter a different user name.", again.Html)
     End Sub
@@ -78,7 +76,7 @@ Public Class AccountTests
     Public Sub GetUserNumberGivesTheMembersNumberOrZero()
         Dim name As String = Nothing
         Browser.Member(name)
-        Assert.Equal(CLng(Db.Scalar("SELECT UserId FROM aspnet_Users WHERE UserName = ?", name)), CLng(Class1.getUserNumber(name)))
+        Assert.Equal(Db.UserNo(name), CLng(Class1.getUserNumber(name)))
         Assert.Equal(0, Class1.getUserNumber("nobody-" & Guid.NewGuid().ToString()))
     End Sub
 End Class

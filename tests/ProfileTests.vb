@@ -20,10 +20,6 @@ Public Class ProfileTests
         Db.Scalar("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < ?) " & insert, count, id)
     End Sub
 
-    Private Shared Function UserNo(ByVal name As String) As Object
-        Return Db.Scalar("SELECT UserId FROM aspnet_Users WHERE UserName = ?", name)
-    End Function
-
     ' The role in UserPictures and the account's roles.
     Private Shared Function Role(ByVal name As String) As Object
         Return Db.Scalar("SELECT RoleOfUser || ',' || (SELECT group_concat(Rolename) FROM UsersInRoles WHERE UsersInRoles.Username = ?) FROM UserPictures WHERE UserName = ?", name, UserNo(name))

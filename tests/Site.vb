@@ -81,10 +81,15 @@ Public Class Browser
     Public Shared Function Member(ByRef name As String) As Browser
         name = "m" & Guid.NewGuid().ToString("N").Substring(0, 12)
         Dim b As New Browser()
-        b.Open("Register.aspx")
-        b.Submit("UserName", name, "Password", "Passw0rd!", "ConfirmPassword", "Passw0rd!", "Email", name & "@example.org",
-                 "Question", "Cake?", "Answer", "Yes", "StepNextButtonButton", "Create User")
+        b.Register(name)
         Return b
+    End Function
+
+    ' Fills in and sends Register.aspx for name.
+    Public Function Register(ByVal name As String) As String
+        Open("Register.aspx")
+        Return Submit("UserName", name, "Password", "Passw0rd!", "ConfirmPassword", "Passw0rd!", "Email", name & "@example.org",
+                      "Question", "Cake?", "Answer", "Yes", "StepNextButtonButton", "Create User")
     End Function
 End Class
 
@@ -110,5 +115,10 @@ Public Module Db
                 Return cmd.ExecuteScalar()
             End Using
         End Using
+    End Function
+
+    ' The member number of the member called name.
+    Public Function UserNo(ByVal name As String) As Long
+        Return CLng(Scalar("SELECT UserId FROM aspnet_Users WHERE UserName = ?", name))
     End Function
 End Module

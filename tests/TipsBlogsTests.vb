@@ -7,7 +7,7 @@ Public Class TipsBlogsTests
     Private Shared Function Member(ByVal role As String, Optional ByRef name As String = Nothing, Optional ByRef no As Long = 0) As Browser
         Dim b As Browser = Browser.Member(name)
         If role IsNot Nothing Then Db.Scalar("INSERT INTO UsersInRoles VALUES (?, ?, '/')", name, role)
-        no = CLng(Db.Scalar("SELECT UserId FROM aspnet_Users WHERE UserName = ?", name))
+        no = Db.UserNo(name)
         Return b
     End Function
 
