@@ -237,12 +237,17 @@ Public Class Class1
 
         myData = myCommand.ExecuteReader
         myData.Read()
-        If myData.HasRows Then
+        Try
+            If myData.HasRows Then
 
-            Return myData("Rating")
-        Else
-            Return 0
-        End If
+                Return myData("Rating")
+            Else
+                Return 0
+            End If
+        Finally
+            myData.Close()
+            myconnection.Close()
+        End Try
     End Function
     Public Shared Function rateTheCake(ByVal userId As Integer, ByVal cakeId As Integer, ByVal rating As Integer)
         ' A result above 0 means a row exists and is updated; otherwise a new row is inserted.

@@ -2,12 +2,12 @@ Imports System.Web.UI.WebControls
 Imports System.Web.Security
 Public Class MyProfile
     Inherits System.Web.UI.Page
-    Public Shared cakepointsok As Boolean = False
-    Public Shared totalcakesok As Boolean = False
-    Public Shared averagecakeok As Boolean = False
-    Public Shared cakecomments As Boolean = False
-    Public Shared tipcountok As Boolean = False
-    Public Shared tiplikeok As Boolean = False
+    Public cakepointsok As Boolean = False
+    Public totalcakesok As Boolean = False
+    Public averagecakeok As Boolean = False
+    Public cakecomments As Boolean = False
+    Public tipcountok As Boolean = False
+    Public tiplikeok As Boolean = False
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If User.Identity.IsAuthenticated = True Then
@@ -60,6 +60,10 @@ Public Class MyProfile
         Else
             play.Text = "You are still in trail mode. To get your Stats and be able to change your profile picture you must add a cake and a comment"
         End If
+        SelectPPResult.Close()
+        SelectPPConnection.Close()
+        SelectPPCommand.Dispose()
+        SelectPPConnection.Dispose()
 
 
     End Sub
@@ -199,12 +203,17 @@ Public Class MyProfile
         selectConnection.Open()
         Dim selectResult As OleDb.OleDbDataReader = selectCommand.ExecuteReader
         selectResult.Read()
-        If selectResult.HasRows Then
-            Return selectResult.GetValue(1)
-            'They have a count
-        Else
-            Return 0
-        End If
+        Try
+            If selectResult.HasRows Then
+                Return selectResult.GetValue(1)
+                'They have a count
+            Else
+                Return 0
+            End If
+        Finally
+            selectResult.Close()
+            selectConnection.Close()
+        End Try
     End Function
     Public Function getTipCCount()
         Dim selectSQL As String = "SELECT * FROM TipLikeCount WHERE Author = @f1"
@@ -214,12 +223,17 @@ Public Class MyProfile
         selectConnection.Open()
         Dim selectResult As OleDb.OleDbDataReader = selectCommand.ExecuteReader
         selectResult.Read()
-        If selectResult.HasRows Then
-            Return selectResult.GetValue(1)
-            'They have a count
-        Else
-            Return 0
-        End If
+        Try
+            If selectResult.HasRows Then
+                Return selectResult.GetValue(1)
+                'They have a count
+            Else
+                Return 0
+            End If
+        Finally
+            selectResult.Close()
+            selectConnection.Close()
+        End Try
     End Function
     Protected Sub Repeater1_ItemCommand(ByVal source As Object, ByVal e As RepeaterCommandEventArgs) Handles Repeater1.ItemCommand
         Dim item As RepeaterItem = e.Item
@@ -263,8 +277,7 @@ Public Class MyProfile
     End Function
     Protected Sub btn_cashIn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_cashIn.Click
         'If you have all coniditions success then remove current role add new role and update table
-        'The flags are Shared: clear them and bind this member's stats, which set them
-        cakepointsok = False : totalcakesok = False : averagecakeok = False : cakecomments = False : tipcountok = False : tiplikeok = False
+        'Bind this member's stats, which set the flags
         Repeater1.DataBind()
         'Bronze
         If User.IsInRole("Bronze") Then

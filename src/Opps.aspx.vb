@@ -5,7 +5,7 @@ Public Class opps
         If Request.Params("id") = Nothing Then
             Label1.Text = "There was an error but we are not sure why! Sorry about that."
         Else
-            Dim id As Integer = Request.Params("id")
+            Dim id As Integer = Val(Request.Params("id"))
             Select Case id
 
                 Case 1

@@ -39,9 +39,10 @@ Public Class addacake
 
         'get the ID for the record just added
 
-        Dim sqlGetCakeId As String = "SELECT MAX(ID) FROM Cakes"
+        Dim sqlGetCakeId As String = "SELECT MAX(ID) FROM Cakes WHERE Author = @f1"
         Dim connection2 As New OleDbConnection(ConfigurationManager.ConnectionStrings("CakeConnection").ConnectionString)
         Dim command2 As New OleDbCommand(sqlGetCakeId, connection2)
+        command2.Parameters.AddWithValue("@f1", userId)
         connection2.Open()
         ' The insert above guarantees a row, so MAX is never null here.
         Dim newCakeId As Integer = CInt(command2.ExecuteScalar())

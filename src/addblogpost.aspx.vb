@@ -39,7 +39,7 @@ Public Class addblogpost
         databaseConnection.Close()
         databaseCommand.Dispose()
         databaseConnection.Dispose()
-        Dim redirectname As String = "Blogs.aspx?blogId=" + User.Identity.Name + "&uno=" & Class1.getUserNumber(User.Identity.Name)
+        Dim redirectname As String = "Blogs.aspx?blogId=" + Server.UrlEncode(User.Identity.Name) + "&uno=" & Class1.getUserNumber(User.Identity.Name)
         Response.Redirect(redirectname)
 
     End Sub

@@ -6,7 +6,7 @@ Public Class blogselect
     End Sub
 
     Function getLink(ByVal username As String, ByVal userid As Integer)
-        Return ("<A href=Blogs.aspx?blogId=" & username & "&uno=" & CStr(userid) & ">" & username & "'s Blog </a>")
+        Return ("<A href=""Blogs.aspx?blogId=" & Server.UrlEncode(username) & "&uno=" & CStr(userid) & """>" & Server.HtmlEncode(username) & "'s Blog </a>")
     End Function
 
 End Class

@@ -8,16 +8,16 @@ Imports System.Configuration
 Partial Public Class newtips
     Inherits System.Web.UI.Page
     ''' <summary>
-    ''' Shared, so every request in the application reads and writes these same arrays. Slots 1 to
-    ''' 81 are the 9×9 grid numbered row by row, and slot 0 is never used.
+    ''' Each request has its own arrays. Slots 1 to 81 are the 9×9 grid numbered row by row, and
+    ''' slot 0 is never used.
     ''' </summary>
-    Public Shared imagesquares(81) As String
+    Public imagesquares(81) As String
     ''' <summary>
     ''' The button handlers fill pics and CakeNum in step, so index n of both always describes the
     ''' same cake.
     ''' </summary>
-    Public Shared pics(81) As String
-    Public Shared CakeNum(81) As Integer
+    Public pics(81) As String
+    Public CakeNum(81) As Integer
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
     End Sub
@@ -45,7 +45,7 @@ Partial Public Class newtips
         Dim L5 As Integer
         'loop to clear the content of imagesqaures array
         For key = 1 To 81
-            ' Cleared first because the arrays are Shared and still hold the previous wall.
+            ' Cleared first, so a second wall on the same request starts from an empty grid.
             imagesquares(key) = Nothing
         Next
         'hold the current loop
@@ -383,8 +383,7 @@ Partial Public Class newtips
         mydatareader = mycommand.ExecuteReader()
         ' Read is called before HasRows, so the first row is already current when the loop starts.
         mydatareader.Read()
-        ' With no rows, pics and CakeNum keep whatever the last call left, and makeWall still
-        ' runs.
+        ' With no rows, pics and CakeNum stay empty, and makeWall still runs.
         If mydatareader.HasRows Then
             WallNum = 1
             ' AndAlso stops before another Read once all 81 slots are full.
@@ -404,7 +403,8 @@ Partial Public Class newtips
 
             Next
         End If
-
+        mydatareader.Close()
+        myconnection.Close()
 
         makeWall()
 
@@ -435,7 +435,8 @@ Partial Public Class newtips
 
             Next
         End If
-
+        mydatareader.Close()
+        myconnection.Close()
 
         makeWall()
 

@@ -4,12 +4,12 @@ Imports System.Data.OleDb
 Public Class testPage
     Inherits System.Web.UI.Page
     ''' <summary>
-    ''' These are Shared, so one copy serves every request and user. Slots 1 to 81 hold the 9×9 grid
-    ''' row by row, with square 10 starting row two. Index 0 is never used.
+    ''' Each request has its own copy. Slots 1 to 81 hold the 9×9 grid row by row, with square 10
+    ''' starting row two. Index 0 is never used.
     ''' </summary>
-    Public Shared imagesquares(81) As String
-    Public Shared pics(81) As String
-    Public Shared CakeNum(81) As Integer
+    Public imagesquares(81) As String
+    Public pics(81) As String
+    Public CakeNum(81) As Integer
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
     End Sub
@@ -314,6 +314,8 @@ Public Class testPage
                 CakeNum(x) = 100
             Next
         End If
+        popdr.Close()
+        connect.Close()
         makeWall()
     End Sub
 
@@ -342,6 +344,8 @@ Public Class testPage
                 CakeNum(x) = 100
             Next
         End If
+        popdr.Close()
+        connect.Close()
         makeWall()
     End Sub
 End Class

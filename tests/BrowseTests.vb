@@ -120,8 +120,7 @@ Public Class BrowseTests
     <Fact>
     Public Sub CheckLocoRefusesABlockOverAFilledCell()
         Dim wall As New newtips()
-        Array.Clear(newtips.imagesquares, 0, newtips.imagesquares.Length)
-        newtips.imagesquares(21) = "x"
+        wall.imagesquares(21) = "x"
         Assert.False(CBool(wall.checkloco(2, 11)))
         Assert.True(CBool(wall.checkloco(2, 10)))
         Assert.False(CBool(wall.checkloco(3, 1)))

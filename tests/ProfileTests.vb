@@ -122,5 +122,7 @@ Public Class ProfileTests
         Dim b As New Browser()
         b.Open("numberadder.aspx")
         Assert.Contains("The sum of the 2 numbers is 6.5", b.Submit("tbNoOne", "2.5", "tbNoTwo", "4", "btnAdd", "Add"))
+        ' The validators let an empty box through.
+        Assert.Contains("Please enter two numbers", b.Submit("tbNoOne", "", "tbNoTwo", "4", "btnAdd", "Add"))
     End Sub
 End Class

@@ -77,9 +77,10 @@ Public Class Browser
         Return Html
     End Function
 
-    ' A new member, registered through Register.aspx and so signed in, with a name of its own.
+    ' A new member, registered through Register.aspx and so signed in, with a name of its own after
+    ' any name given.
     Public Shared Function Member(ByRef name As String) As Browser
-        name = "m" & Guid.NewGuid().ToString("N").Substring(0, 12)
+        name &= "m" & Guid.NewGuid().ToString("N").Substring(0, 12)
         Dim b As New Browser()
         b.Register(name)
         Return b

@@ -97,16 +97,16 @@ Public Class TipsBlogsTests
 
     <Fact>
     Public Sub GoldMemberWritesAPostThatHisBlogShowsNewestFirstAndTheListLinks()
-        Dim name As String = Nothing, no As Long
+        Dim name As String = "Ann & O'Neil ", no As Long
         Dim b As Browser = Member("Gold", name, no)
         b.Open("addblogpost.aspx")
         b.Submit("tb_title", "New post", "tb_post", "Baked today", "btn_Blog", "Post")
-        Assert.Equal("/Blogs.aspx?blogId=" & name & "&uno=" & no, b.Location)
+        Assert.Equal("/Blogs.aspx?blogId=" & Net.WebUtility.UrlEncode(name) & "&uno=" & no, b.Location)
         Db.Scalar("INSERT INTO Blogs (Author, BlogTitle, BlogContent, CreatedDate) VALUES (?, 'Old post', 'Long ago', '2001-02-03 00:00:00')", no)
         Dim html As String = b.Follow()
-        Assert.Contains(name & "</span>'s Blog", html)
+        Assert.Contains(Net.WebUtility.HtmlEncode(name) & "</span>'s Blog", html)
         Assert.Matches("New post.*" & Date.Today.ToString("d") & ".*Baked today.*Old post.*Long ago", html.Replace(vbLf, " "))
-        Assert.Contains("<A href=Blogs.aspx?blogId=" & name & "&uno=" & no & ">" & name & "'s Blog </a>", b.Open("blogselect.aspx"))
+        Assert.Contains("<A href=""Blogs.aspx?blogId=" & Net.WebUtility.UrlEncode(name) & "&uno=" & no & """>" & Net.WebUtility.HtmlEncode(name) & "'s Blog </a>", b.Open("blogselect.aspx"))
     End Sub
 
     <Fact>
