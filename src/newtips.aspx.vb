@@ -27,22 +27,20 @@ Partial Public Class newtips
     ''' order.
     ''' </summary>
     Public Function makeWall()
-        'hold the length
-        Dim length As Integer
         'hold the starting squares count
         Dim ss As Integer
         'hold locotion status for 2 squares at a time
         Dim locostate As Boolean
-        'hold locotion status for a square and fill statis
-        Dim locostate2, fillstatus As Boolean
+        'hold fill status
+        Dim fillstatus As Boolean
         'hold iterator
         Dim i As Integer
         'instantiate random function
         Dim ran As New Random
         'hold a key for every 2D array
         Dim key As Integer
-        'hold the length for 5
-        Dim L5 As Integer
+        'hold the cake id
+        Dim cakeId As Integer
         'loop to clear the content of imagesqaures array
         For key = 1 To 81
             ' Cleared first, so a second wall on the same request starts from an empty grid.
@@ -51,8 +49,8 @@ Partial Public Class newtips
         'hold the current loop
         Dim count As Integer = 1
         'setup firstpic
-        L5 = CakeNum(count)
-        Dim L5pic As String = pics(count)
+        cakeId = CakeNum(count)
+        Dim cakePic As String = pics(count)
         ' count is the next unused entry of pics and CakeNum; each placed tile and each single
         ' cell takes exactly one.
         count += 1
@@ -65,7 +63,7 @@ Partial Public Class newtips
             ss = ran.Next(1, 81)
         Loop
         'add the picture into imagesquares
-        fillgrid(ss, 5, L5pic, L5)
+        fillgrid(ss, 5, cakePic, cakeId)
         'fill level4 cake
         locostate = False
         fillstatus = False
@@ -93,10 +91,10 @@ Partial Public Class newtips
         Loop
         ' Only a tile that was actually placed consumes a cake.
         If fillstatus = False Then
-            L5 = CakeNum(count)
-            L5pic = pics(count)
+            cakeId = CakeNum(count)
+            cakePic = pics(count)
             count += 1
-            fillgrid(ss, 4, L5pic, L5)
+            fillgrid(ss, 4, cakePic, cakeId)
         End If
 
         'fill level3 cake
@@ -120,10 +118,10 @@ Partial Public Class newtips
             End If
         Loop
         If fillstatus = False Then
-            L5 = CakeNum(count)
-            L5pic = pics(count)
+            cakeId = CakeNum(count)
+            cakePic = pics(count)
             count += 1
-            fillgrid(ss, 3, L5pic, L5)
+            fillgrid(ss, 3, cakePic, cakeId)
         End If
 
         'fill level3 cake
@@ -148,10 +146,10 @@ Partial Public Class newtips
             End If
         Loop
         If fillstatus = False Then
-            L5 = CakeNum(count)
-            L5pic = pics(count)
+            cakeId = CakeNum(count)
+            cakePic = pics(count)
             count += 1
-            fillgrid(ss, 3, L5pic, L5)
+            fillgrid(ss, 3, cakePic, cakeId)
         End If
 
         'fill level2 cake
@@ -175,10 +173,10 @@ Partial Public Class newtips
             End If
         Loop
         If fillstatus = False Then
-            L5 = CakeNum(count)
-            L5pic = pics(count)
+            cakeId = CakeNum(count)
+            cakePic = pics(count)
             count += 1
-            fillgrid(ss, 2, L5pic, L5)
+            fillgrid(ss, 2, cakePic, cakeId)
         End If
 
         'fill level2 cake
@@ -202,10 +200,10 @@ Partial Public Class newtips
             End If
         Loop
         If fillstatus = False Then
-            L5 = CakeNum(count)
-            L5pic = pics(count)
+            cakeId = CakeNum(count)
+            cakePic = pics(count)
             count += 1
-            fillgrid(ss, 2, L5pic, L5)
+            fillgrid(ss, 2, cakePic, cakeId)
         End If
 
         'fill level2 cake
@@ -229,10 +227,10 @@ Partial Public Class newtips
             End If
         Loop
         If fillstatus = False Then
-            L5 = CakeNum(count)
-            L5pic = pics(count)
+            cakeId = CakeNum(count)
+            cakePic = pics(count)
             count += 1
-            fillgrid(ss, 2, L5pic, L5)
+            fillgrid(ss, 2, cakePic, cakeId)
         End If
 
         'filling everything left into trizones
@@ -244,10 +242,10 @@ Partial Public Class newtips
             ' In VB an empty string also equals Nothing, so a cell holding "" counts as free.
             If imagesquares(cursq) = Nothing Then
 
-                L5 = CakeNum(count)
-                L5pic = pics(count)
+                cakeId = CakeNum(count)
+                cakePic = pics(count)
                 count += 1
-                imagesquares(cursq) = ("<div class=crop><a href=details.aspx?cakeNo=" & L5 & "><img src=""" & L5pic & """ style=""width:100px; height:100px;""></a></div>")
+                imagesquares(cursq) = ("<div class=crop><a href=details.aspx?cakeNo=" & cakeId & "><img src=""" & cakePic & """ style=""width:100px; height:100px;""></a></div>")
             End If
             cursq = cursq + 1
         Loop
@@ -322,14 +320,13 @@ Partial Public Class newtips
     Function fillgrid(ByVal ss As Integer, ByVal len As Integer, ByVal pic As String, ByVal cid As Integer)
         ' Writes len×len cells starting at ss, each showing the whole picture scaled to len*100
         ' px.
-        Dim heightagain, font As Integer
+        Dim size As Integer
         'hold the margin made for each nth square
         Dim margin, mtop As Integer
         Dim cimagesq As Integer
-        font = len * 100
+        size = len * 100
         'start fill in process
         cimagesq = ss
-        Dim sqend As Integer
         For v = 0 To len - 1
             'make margin for top and table for each loop
             mtop = v * 100
@@ -341,7 +338,7 @@ Partial Public Class newtips
                 cimagesq = ss + i
                 ' For example, with len 3 the cell at row v=1, column i=2 holds a 300px image
                 ' shifted left 200px and up 100px, so its 100px window shows that slice.
-                imagesquares(cimagesq) = ("<div class=crop><a href=details.aspx?cakeNo=" & cid & "><img src=""" & pic & """style=""width:" & font & "px; height:" & font & "px; margin-left:-" & margin & "px; margin-top:-" & mtop & "px;""></a></div>")
+                imagesquares(cimagesq) = ("<div class=crop><a href=details.aspx?cakeNo=" & cid & "><img src=""" & pic & """style=""width:" & size & "px; height:" & size & "px; margin-left:-" & margin & "px; margin-top:-" & mtop & "px;""></a></div>")
             Next
             'move to the next row
             ss = ss + 9
@@ -354,7 +351,6 @@ Partial Public Class newtips
     ''' cell.
     ''' </summary>
     Function checkloco(ByVal len As Integer, ByVal ss As Integer)
-        Dim heightagain As Integer
         Dim cimagesq As Integer = ss
         For v = 0 To len - 1
             For i = 0 To len - 1
