@@ -45,7 +45,7 @@ Public Class Class1
         Return userId
     End Function
     'make sure the tag is getting in to the db 
-    Public Shared Function addTag(ByVal listId, ByVal cakeId)
+    Public Shared Function addTag(ByVal tagId, ByVal cakeId)
         ' The tag id comes first in the signature but second in the SQL, so callers pass (tag id,
         ' cake id).
         Dim sqlstr As String = "INSERT INTO CakeTagsLink (C_FID,CT_FID) VALUES (@f1,@f2)"
@@ -53,9 +53,9 @@ Public Class Class1
         'rebuild
         Dim MyConnection As New OleDbConnection(ConfigurationManager.ConnectionStrings("CakeConnection").ConnectionString)
         Dim MyCommand As New OleDbCommand(sqlstr, MyConnection)
-        ' Added in SQL order: cakeId fills C_FID and listId fills CT_FID.
+        ' Added in SQL order: cakeId fills C_FID and tagId fills CT_FID.
         MyCommand.Parameters.AddWithValue("@f1", cakeId)
-        MyCommand.Parameters.AddWithValue("@f2", listId)
+        MyCommand.Parameters.AddWithValue("@f2", tagId)
 
         MyConnection.Open()
 

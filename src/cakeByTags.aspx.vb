@@ -31,9 +31,9 @@ Public Class cakeByTags
 
         For Each item As ListItem In cblTags.Items
             If item.Selected Then
-                Dim strInsertQuery As String = "SELECT * FROM CakeTagsLink WHERE C_FID = @f1 AND CT_FID = @f2"
+                Dim strSelectQuery As String = "SELECT * FROM CakeTagsLink WHERE C_FID = @f1 AND CT_FID = @f2"
                 Dim conSelect As New OleDbConnection(ConfigurationManager.ConnectionStrings("CakeConnection").ConnectionString)
-                Dim cmdSelect As New OleDbCommand(strInsertQuery, conSelect)
+                Dim cmdSelect As New OleDbCommand(strSelectQuery, conSelect)
                 cmdSelect.Parameters.AddWithValue("@f1", cakeNo)
                 cmdSelect.Parameters.AddWithValue("@f2", item.Value)
                 conSelect.Open()

@@ -21,7 +21,7 @@ Public Class mixingbowl
     ''' </summary>
     Public Function getpics(ByVal cakeNo As Integer, ByVal picloco As String) As Object
 
-        Dim b As Boolean = True
+        Dim show As Boolean = True
         For Each itm As System.Web.UI.WebControls.ListItem In cbl_recipe.Items
             If itm.Selected = True Then
                 Dim comm As String = "SELECT * FROM RecipeTagLink WHERE C_FID = @f1 AND R_FID = @f2"
@@ -36,7 +36,7 @@ Public Class mixingbowl
                 If dbReader.HasRows Then
 
                 Else
-                    b = False
+                    show = False
                 End If
                 dbReader.Close()
                 conne.Close()
@@ -45,7 +45,7 @@ Public Class mixingbowl
             End If
         Next
 
-        If b = True Then
+        If show = True Then
             Dim out As String = "<a href=details.aspx?cakeNo="
 
             out &= cakeNo

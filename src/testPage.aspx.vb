@@ -258,11 +258,11 @@ Public Class testPage
         Dim addhei As Integer = addwid
         Dim usess As Integer = ss
         For y = 0 To len - 1
-            Dim addss As Integer = y * 100
+            Dim addtop As Integer = y * 100
             For x = 0 To len - 1
-                Dim addtop As Integer = x * 100
+                Dim addleft As Integer = x * 100
                 usess = ss + x
-                imagesquares(usess) = "<div class=crop><a href=details.aspx?cakeNo=" & cid & "><img src=""" & Server.HtmlEncode(pic) & """style=""width:" & addwid & "px; height:" & addhei & "px; margin-left:-" & addtop & "px; margin-top:-" & addss & "px;""></a></div>"
+                imagesquares(usess) = "<div class=crop><a href=details.aspx?cakeNo=" & cid & "><img src=""" & Server.HtmlEncode(pic) & """style=""width:" & addwid & "px; height:" & addhei & "px; margin-left:-" & addleft & "px; margin-top:-" & addtop & "px;""></a></div>"
             Next
             ' ss is ByVal, so moving it down a row here leaves the caller's value unchanged.
             ss = ss + 9
