@@ -62,18 +62,18 @@ Public Class tips
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         'this happens when the button has been clicked
         If (User.Identity.IsAuthenticated) Then 'if user is logged in then
-            Dim k As Integer 'integer K is made
-            Dim u As Integer 'integer U is made
+            Dim tipId As Integer 'integer tipId is made
+            Dim userId As Integer 'integer userId is made
 
-            k = ListView1.SelectedValue 'k is set to the selected value of the tip
-            u = Class1.getUserNumber(User.Identity.Name) 'the integer U is set to the number of the logged in user
+            tipId = ListView1.SelectedValue 'tipId is set to the selected value of the tip
+            userId = Class1.getUserNumber(User.Identity.Name) 'the integer userId is set to the number of the logged in user
             Dim insertQuery As String 'creates the insertQuery datatype as a string
-            ' Parameters are positional as above, so k must be added before u.
+            ' Parameters are positional as above, so tipId must be added before userId.
             insertQuery = "INSERT INTO TipLike (TipID,UserId) VALUES (@F1,@F2)" 'the query inserts the tip id and the id of the user into TipLike
             Dim conn As OleDbConnection = New OleDbConnection(ConfigurationManager.ConnectionStrings("CakeConnection").ConnectionString) 'creates the database connection
             Dim command As OleDbCommand = New OleDbCommand(insertQuery, conn) 'creates the command to add things to the database
-            command.Parameters.AddWithValue("@f1", k) 'add with value the first parameter which is K the selected item from the list
-            command.Parameters.AddWithValue("@f2", u) 'second parameter is the user
+            command.Parameters.AddWithValue("@f1", tipId) 'add with value the first parameter which is tipId the selected item from the list
+            command.Parameters.AddWithValue("@f2", userId) 'second parameter is the user
             conn.Open() 'opens the connection
             command.ExecuteNonQuery() 'runs the insert
             conn.Close() 'closes for server memory
