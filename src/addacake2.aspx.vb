@@ -18,10 +18,7 @@ Public Class addacake2
 
         Else
             Dim theTags() As String
-            Dim Tag As String
-            Tag = tb_tags.Text
-            Dim s As String = Tag
-            theTags = s.Split(New Char() {","c})
+            theTags = tb_tags.Text.Split(New Char() {","c})
 
             For Each theTag As String In theTags
                 Class1.addNewTag(theTag, cakeId)
@@ -40,10 +37,7 @@ Public Class addacake2
 
         Else
             Dim theTags() As String
-            Dim Tag As String
-            Tag = tb_rtags.Text
-            Dim s As String = Tag
-            theTags = s.Split(New Char() {","c})
+            theTags = tb_rtags.Text.Split(New Char() {","c})
 
             For Each theTag As String In theTags
                 Class1.addNewrTag(theTag, cakeId)
